@@ -48,7 +48,7 @@ Partial Public Class frmMain
         optAddressEdit = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Option", "AddressEdit", "")
         optSubjectEdit = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Option", "SubjectEdit", "")
         optSubjectType = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Option", "SubjectType", "")
-        optSubjectByte = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Option", "Subjectbyte", "")
+        optSubjectByte = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Option", "SubjectByte", "")
         optFolderGene = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Option", "FolderGene", "")
         optFolderPath = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Option", "FolderPath", "")
         '決定した設定を保存

@@ -43,7 +43,7 @@ Public Class frmOption
         optAddressEdit = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "AddressEdit", "")
         optSubjectEdit = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "SubjectEdit", "")
         optSubjectType = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "SubjectType", "")
-        optSubjectByte = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "Subjectbyte", "")
+        optSubjectByte = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "SubjectByte", "")
         optFolderGene = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "FolderGene", "")
         optFolderPath = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "FolderPath", "")
 
@@ -126,7 +126,7 @@ Public Class frmOption
 		optAddressEdit = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "AddressEdit", "")
 		optSubjectEdit = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "SubjectEdit", "")
 		optSubjectType = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "SubjectType", "")
-		optSubjectByte = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "Subjectbyte", "")
+		optSubjectByte = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "SubjectByte", "")
 		optFolderGene = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "FolderGene", "")
 		optFolderPath = GetSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "FolderPath", "")
 	End Sub
@@ -214,7 +214,7 @@ Public Class frmOption
             SaveSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "SubjectType", "0")
         End If
 
-        ' Registry value names ignore case, so this is the value Load reads as "Subjectbyte".
+        ' The subject length, read back under the same name by frmMain and this form.
         SaveSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Option", "SubjectByte", Me.txtSubjectByte.Text)
 
         If Me.FolderGene.Checked Then
