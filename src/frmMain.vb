@@ -782,6 +782,11 @@ ERH:
                                 ReadConvMail1 = ReadConvItem(0)
                                 ReadConvItem = bobj.ReadMail(objTempFile, "subject:nobody:nofile:", AttachFolderPath)
                                 ReadConvMail2 = ReadConvItem(0)
+                                ' A subject that is made from the body below is compared as it
+                                ' will be written.
+                                If (optSubjectEdit = 1) And (ReadConvMail2 = "subject:" Or ReadConvMail2 = "Subject: ") And (optSubjectType <> 1 Or cIRMCTYPE = "SMS") Then
+                                    ReadConvMail2 = "Subject: " & Mid(Replace(Replace(Replace(Replace(cVSMSBODY, Chr(13) & Chr(10), ""), Chr(13), ""), Chr(10), ""), Chr(9), "   "), 1, optSubjectByte)
+                                End If
                                 If ReadConvMail1 = ReadConvMail2 Then
                                     Exit For
                                 End If
