@@ -9,7 +9,7 @@ Public Class ConvertTests
     ''' <summary>
     ''' One vMessage: the vCards of sender and receiver, then the mail's headers and body.
     ''' </summary>
-    Private Shared Function Vmsg(ByVal headers As String(), Optional ByVal body As String = "本文です。よろしく", Optional ByVal irmcType As String = "INET") As String()
+    Friend Shared Function Vmsg(ByVal headers As String(), Optional ByVal body As String = "本文です。よろしく", Optional ByVal irmcType As String = "INET") As String()
         Dim lines As New List(Of String) From {"BEGIN:VMSG", "VERSION:1.1", "X-IRMC-BOX:INBOX", "X-IRMC-TYPE:" & irmcType,
             "BEGIN:VCARD", "VERSION:2.1", "EMAIL:hanako@example.jp", "END:VCARD", "BEGIN:VENV",
             "BEGIN:VCARD", "VERSION:2.1", "TEL:09012345678", "END:VCARD", "BEGIN:VENV", "BEGIN:VBODY"}
@@ -18,7 +18,7 @@ Public Class ConvertTests
         Return lines.ToArray()
     End Function
 
-    Private Shared Function VmgFile(ByVal ParamArray messages As String()()) As String
+    Friend Shared Function VmgFile(ByVal ParamArray messages As String()()) As String
         Dim file As String = Path.Combine(NewFolder(), "mail.vmg")
         WriteSjis(file, messages.SelectMany(Function(m) m).ToArray())
         Return file
@@ -28,7 +28,7 @@ Public Class ConvertTests
     ''' Picks the files with 入力ファイルを選択 (いいえ: files) and the output folder, and presses
     ''' 実行; the completion message and the failing opening of the output folder are answered.
     ''' </summary>
-    Private Shared Function Convert(ByVal ParamArray files As String()) As String
+    Friend Shared Function Convert(ByVal ParamArray files As String()) As String
         Dim output As String = Path.Combine(NewFolder(), "out")
         Answering(Sub() frm1.Button1.PerformClick(), Reply(DialogResult.No), PickFiles(files))
         frm1.Txt_output.Text = output

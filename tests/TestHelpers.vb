@@ -89,8 +89,8 @@ Module TestHelpers
                 If top Is Nothing OrElse Not top.Modal OrElse handled.Contains(top) Then Return
                 handled.Add(top)
                 If queue.Count = 0 Then
-                    failure = New Exception("unexpected dialog: " & top.Text & " " & MessageText(top))
-                    top.DialogResult = DialogResult.Cancel
+                    If failure Is Nothing Then failure = New Exception("unexpected dialog: " & top.Text & " " & MessageText(top))
+                    top.DialogResult = DialogResult.No
                     Return
                 End If
                 Dim answer As Action(Of Form) = queue.Dequeue()
