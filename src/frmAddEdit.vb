@@ -69,6 +69,7 @@ Public Class frmAddEdit
         ' GetSetting returns "" for a missing key, which leaves the designer value. Y and column 2
         ' are read only behind X and column 1 because Closed always writes each pair together.
         If strXpos <> "" Then
+            Me.StartPosition = FormStartPosition.Manual
             Me.Location = New System.Drawing.Point(CInt(strXpos), CInt(strYpos))
         End If
         If strHeight <> "" Then

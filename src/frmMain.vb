@@ -43,7 +43,8 @@ Partial Public Class frmMain
         '設定を読み出す
         optX = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Settings", "MainX", "")
         optY = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Settings", "MainY", "")
-        If optX <> "" Then Me.Location = New Point(optX, optY)
+        ' Manual keeps the start position from moving the restored place.
+        If optX <> "" Then Me.StartPosition = FormStartPosition.Manual : Me.Location = New Point(optX, optY)
 
         optAddressEdit = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Option", "AddressEdit", "")
         optSubjectEdit = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Option", "SubjectEdit", "")
@@ -1167,6 +1168,8 @@ ERH:
         If counter > 0 Then
             ' Matches the open dialog: FileCount is the last index.
             FileCount = counter - 1
+            ' Drops the slots of the files that were not taken, so none is left as Nothing.
+            ReDim Preserve FileTbl(FileCount)
         End If
 
         ' ReDim leaves entries as Nothing, which equals "" in VB, so this means nothing matched.

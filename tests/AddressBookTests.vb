@@ -54,11 +54,13 @@ Public Class AddressBookTests
                           Assert.Equal({"花子,hanako@example.jp", "太郎,09012345678", "次郎,jiro@docomo.ne.jp"}, Rows(book))
                           Assert.Equal({9, 8, 8}, book.ListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.ImageIndex).ToArray())
                           Assert.StartsWith("3 件", book.StatusBarPanel2.Text)
+                          book.Location = New Drawing.Point(30, 20)
                           book.Width = 500
                           book.ListView1.Columns(1).Width = 111
                           book.Close()
                       End Sub)
         InAddressBook(Sub(book)
+                          Assert.Equal(New Drawing.Point(30, 20), book.Location)
                           Assert.Equal(500, book.Width)
                           Assert.Equal(111, book.ListView1.Columns(1).Width)
                           book.Close()
