@@ -37,10 +37,14 @@ Public Class ImageMenuItem
     End Function
 
     Protected Overrides Sub OnMeasureItem(ByVal e As MeasureItemEventArgs)
-        Dim textSize As SizeF = e.Graphics.MeasureString(Me.Text, SystemInformation.MenuFont, New PointF(0, 0), TextFormat())
+        Dim shortcutCaption As String = ShortcutText()
+        Dim textSize As SizeF
+        Using fmt As StringFormat = TextFormat()
+            textSize = e.Graphics.MeasureString(Me.Text, SystemInformation.MenuFont, New PointF(0, 0), fmt)
+        End Using
         Dim width As Integer = CInt(textSize.Width)
-        If ShortcutText() <> "" Then
-            width += ShortcutGap + CInt(e.Graphics.MeasureString(ShortcutText(), SystemInformation.MenuFont).Width)
+        If shortcutCaption <> "" Then
+            width += ShortcutGap + CInt(e.Graphics.MeasureString(shortcutCaption, SystemInformation.MenuFont).Width)
         End If
         e.ItemWidth = IconWidth + width + 4
         e.ItemHeight = Math.Max(CInt(textSize.Height) + 4, 20)
@@ -69,12 +73,12 @@ Public Class ImageMenuItem
         End If
 
         Dim textRect As New RectangleF(e.Bounds.X + IconWidth, e.Bounds.Y, e.Bounds.Width - IconWidth - 4, e.Bounds.Height)
-        Using brush As New SolidBrush(textColor)
-            e.Graphics.DrawString(Me.Text, SystemInformation.MenuFont, brush, textRect, TextFormat())
-            If ShortcutText() <> "" Then
-                Dim fmt As StringFormat = TextFormat()
+        Dim shortcutCaption As String = ShortcutText()
+        Using brush As New SolidBrush(textColor), fmt As StringFormat = TextFormat()
+            e.Graphics.DrawString(Me.Text, SystemInformation.MenuFont, brush, textRect, fmt)
+            If shortcutCaption <> "" Then
                 fmt.Alignment = StringAlignment.Far
-                e.Graphics.DrawString(ShortcutText(), SystemInformation.MenuFont, brush, textRect, fmt)
+                e.Graphics.DrawString(shortcutCaption, SystemInformation.MenuFont, brush, textRect, fmt)
             End If
         End Using
     End Sub
