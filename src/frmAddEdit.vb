@@ -167,8 +167,7 @@ Public Class frmAddEdit
         If System.IO.File.Exists(s) = True Then
 
             ' Each line is "address,name" in code page 932, as menuSave writes it; empty lines and
-            ' lines starting with "#" are skipped. Only the first two comma-separated fields are
-            ' read.
+            ' lines starting with "#" are skipped. The name is all that follows the first comma.
             objW = New System.IO.StreamReader(s, System.Text.Encoding.GetEncoding(932))
             ListView1.BeginUpdate()
             ' w counts only added rows, so it stays equal to the new row's index as long as the
@@ -178,7 +177,7 @@ Public Class frmAddEdit
                 addQuery = objW.ReadLine
 
                 If addQuery <> "" And Mid(addQuery, 1, 1) <> "#" Then ' ヘッダ行＆空行
-                    ary1 = Split(addQuery, ",")
+                    ary1 = Split(addQuery, ",", 2)
 
                     ListView1.Items.Add(New ListViewItem(New String() {""}))
                     ListView1.Items(w).SubItems.Add(ary1(1))
@@ -218,20 +217,16 @@ Public Class frmAddEdit
         Dim myResult As Integer
         If EditFlag = 1 Then
             ' 3 + 32 gives Yes, No and Cancel with the question icon; Cancel keeps the window open
-            ' and the changes unsaved.
+            ' and the changes unsaved. Otherwise the window closes once this handler returns.
             myResult = MsgBox("データが更新されています。" + Chr(13) + "保存しますか？", 3 + 32, "確認")
             Select Case myResult
                 Case vbYes
                     '保存実行
                     menuSave_Click(sender, e)
-                    Me.Close()
                 Case vbNo
-                    Me.Close()
                 Case Else
                     e.Cancel = True
             End Select
-        Else
-            Me.Close()
         End If
 
     End Sub
@@ -354,7 +349,7 @@ LOOP_NEXT:
 
         If ListView1.Items.Count > 0 Then
             ListView1.Items(ListView1.Items.Count - 1).Selected = True
-            ListView1.EnsureVisible(ListView1.SelectedItems.Item(0).Index)
+            ListView1.EnsureVisible(ListView1.Items.Count - 1)
         End If
 
         StatusBarPanel2.Text = CStr(ListView1.Items.Count) & " 件" & "　　"
@@ -448,7 +443,12 @@ LOOP_NEXT:
             Exit Sub
         End If
 
-        ' Editing works on the focused row, not on the selection.
+        ' Editing works on the focused row, not on the selection. With no focused row, as after load
+        ' or import, the first selected row is taken; with none selected either, nothing is edited.
+        If ListView1.FocusedItem Is Nothing Then
+            If ListView1.SelectedItems.Count = 0 Then Exit Sub
+            ListView1.SelectedItems(0).Focused = True
+        End If
         addExecMode = "edit"
         addExecName = ListView1.FocusedItem.SubItems(1).Text
         addExecAddress = ListView1.FocusedItem.SubItems(2).Text
@@ -478,10 +478,13 @@ LOOP_NEXT:
         ListView1.EnsureVisible(objItem.Index)
         Dim xType As String
         xType = addTypeGet(addExecAddress)
+        objItem.SubItems(3).Text = xType
         If xType = "cell" Then
             objItem.ImageIndex = 8
         ElseIf xType = "email" Then
             objItem.ImageIndex = 9
+        Else
+            objItem.ImageIndex = -1
         End If
 
 

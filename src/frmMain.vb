@@ -16,7 +16,7 @@ Partial Public Class frmMain
     Private EditMode As String
     Private CustomMoji As String
     ''' <summary>
-    ''' "folder" or "file". Only menuOpen_Click sets it.
+    ''' "folder" or "file". menuOpen_Click sets it; a drop of files onto Txt_input sets "file".
     ''' </summary>
     Private openMode As String
     Private fileNameArray As New ArrayList
@@ -298,7 +298,7 @@ Partial Public Class frmMain
 
     Private Sub menuSave_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menuSave.Click
         FolderBrowserDialog1.Description = "出力先フォルダを選択して下さい。"
-        FolderBrowserDialog1.ShowDialog()
+        If FolderBrowserDialog1.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
         If Len(FolderBrowserDialog1.SelectedPath) = 0 Then Exit Sub
         ' optFolderGene is a string compared as a number under Option Strict Off.
         If optFolderGene = 0 Then
@@ -499,6 +499,7 @@ ERH:
         Dim flgMsgId As Boolean
         Dim flgAddTo As Boolean
         Dim flgVSMS As Boolean
+        Dim flgBody As Boolean
         Dim flgIrmcSms As Boolean
         Dim FileNow As Integer
         Dim MsgCount As Integer
@@ -678,23 +679,23 @@ ERH:
                                     End If
                             End Select
 
-                            ' This is a substring test on the lowercased text, so "to:" anywhere
-                            ' in the message counts as present. To is prepended before From, so
-                            ' From ends up on top.
-                            If InStr(cEML.ToLower, "to:") = 0 Then
+                            ' A header counts as present only at the start of a line, so a "to:"
+                            ' inside a line such as a mail link does not. To is prepended before
+                            ' From, so From ends up on top.
+                            If InStr(vbNewLine & cEML.ToLower, vbNewLine & "to:") = 0 Then
                                 cEML = cTO & cEML
                             End If
-                            If InStr(cEML.ToLower, "from:") = 0 Then
+                            If InStr(vbNewLine & cEML.ToLower, vbNewLine & "from:") = 0 Then
                                 cEML = cFROM & cEML
                             End If
                         End If
                     Else
                         ' Other models add From and To whatever the message type, but only when a
                         ' vCard supplied them.
-                        If InStr(cEML.ToLower, "to:") = 0 AndAlso cTO <> "" Then
+                        If InStr(vbNewLine & cEML.ToLower, vbNewLine & "to:") = 0 AndAlso cTO <> "" Then
                             cEML = cTO & cEML
                         End If
-                        If InStr(cEML.ToLower, "from:") = 0 AndAlso cFROM <> "" Then
+                        If InStr(vbNewLine & cEML.ToLower, vbNewLine & "from:") = 0 AndAlso cFROM <> "" Then
                             cEML = cFROM & cEML
                         End If
                     End If
@@ -718,7 +719,7 @@ ERH:
                             cIRMCTYPE = "INET"
                         End If
                         cSubjectLine = mailItems(4)
-                        bodyItems = Split(mailItems(5), ": ")
+                        bodyItems = Split(mailItems(5), ": ", 2)
                         bodyHead = bodyItems(0)
                         If bodyHead.ToLower = "body" Then
                             cVSMSBODY = bodyItems(1)
@@ -799,11 +800,16 @@ ERH:
 
                         cEML = ""
                         flgVSMS = False
+                        flgBody = False
                         objReader2 = New System.IO.StreamReader(objTempFile, System.Text.Encoding.GetEncoding(932))
                         Do While objReader2.Peek() > -1
                             cOneLine2 = objReader2.ReadLine
                             objTemp = Split(cOneLine2, ": ")
                             objTemp2 = objTemp(0)
+                            ' Lines after the first empty one are the body and are not read as
+                            ' headers.
+                            If cOneLine2 = "" Then flgBody = True
+                            If flgBody Then objTemp2 = ""
                             ' optAddressEdit holds a string and is compared as a number.
                             ' AddressOpen sets it to "0" when address.txt is missing, which turns
                             ' replacement off.
@@ -942,6 +948,7 @@ ERH:
                     flgVCard = 0
                     cFROM = ""
                     cTO = ""
+                    cCharSet = ""
                     flgIrmcSms = False
                     flgDigest = False
                     flgAddTo = False '追加TOフラグ
@@ -983,7 +990,7 @@ ERH:
                                     Else
                                         cOneLine1 = cOneLine1 & tmpOneLine
                                     End If
-                                Loop
+                                Loop Until objReader1.Peek() = -1
                             End If
                         End If
                         '複数行データ
@@ -1083,41 +1090,45 @@ ERH:
             errMsg = errMsg & "処理を中断します。。　　"
             MessageBox.Show(errMsg, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
+        ' Releases the input file and temp.tmp that were being read when the error came.
+        If Not objReader1 Is Nothing Then objReader1.Close()
+        If Not objReader2 Is Nothing Then objReader2.Close()
         ProgressForm.Close()
     End Sub
 
     ''' <summary>
     ''' Reads address.txt as one "address,name" line per entry, skipping blank lines and lines
     ''' starting with "#". A line without a comma raises an error that Button3_Click reports. A
-    ''' missing file turns replacement off.
+    ''' missing file turns replacement off for this run; the saved option is read again on each.
     ''' </summary>
     Private Sub AddressOpen()
         Dim tempArray As Object
         Dim TempLine As String
         Dim readpath As String
 
+        optAddressEdit = GetSetting(Assembly.GetExecutingAssembly.GetName.Name, "Option", "AddressEdit", "")
         readpath = System.IO.Path.Combine(execPath, "address.txt")
         If Not System.IO.File.Exists(readpath) Then
             optAddressEdit = "0"
             Exit Sub
         End If
-        Dim objReader2 As New System.IO.StreamReader(readpath, System.Text.Encoding.GetEncoding(932))
-        ' Cleared first so a rerun does not duplicate entries.
-        AddressTbl.Clear()
-        NameTbl.Clear()
-        While objReader2.Peek() > -1
-            TempLine = objReader2.ReadLine
-            '空白か?
-            If TempLine <> "" Then
-                '#で始まっていないか?
-                If Mid(TempLine, 1, 1) <> "#" Then
-                    tempArray = Split(TempLine, ",")
-                    AddressTbl.Add(tempArray(0))
-                    NameTbl.Add(tempArray(1))
+        Using objReader2 As New System.IO.StreamReader(readpath, System.Text.Encoding.GetEncoding(932))
+            ' Cleared first so a rerun does not duplicate entries.
+            AddressTbl.Clear()
+            NameTbl.Clear()
+            While objReader2.Peek() > -1
+                TempLine = objReader2.ReadLine
+                '空白か?
+                If TempLine <> "" Then
+                    '#で始まっていないか?
+                    If Mid(TempLine, 1, 1) <> "#" Then
+                        tempArray = Split(TempLine, ",", 2)
+                        AddressTbl.Add(tempArray(0))
+                        NameTbl.Add(tempArray(1))
+                    End If
                 End If
-            End If
-        End While
-        objReader2.Close()
+            End While
+        End Using
     End Sub
 
     Private Sub Txt_input_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Txt_input.DragEnter
@@ -1184,6 +1195,7 @@ ERH:
             End Select
             Exit Sub
         Else
+            openMode = "file"
             If FileCount > 0 Then
                 Txt_input.Text = System.IO.Path.GetDirectoryName(FileTbl(0))
             Else

@@ -7,6 +7,11 @@ Imports System.Windows.Forms.Application
 ''' </summary>
 Public Class frmOption
 	Inherits System.Windows.Forms.Form
+
+	''' <summary>
+	''' True when btnDo_Click stopped at the length check, so that OK keeps the form open.
+	''' </summary>
+	Private lengthRefused As Boolean
 	
 	Private Sub btnCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnCancel.Click
 		Me.Close()
@@ -21,7 +26,7 @@ Public Class frmOption
 
         FolderBrowserDialog1.Description = "フォルダを選択して下さい。"
 
-        Call FolderBrowserDialog1.ShowDialog()
+        If FolderBrowserDialog1.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
 
         If Len(FolderBrowserDialog1.SelectedPath) = 0 Then Exit Sub
 
@@ -176,6 +181,7 @@ Public Class frmOption
     Private Sub btnDo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnDo.Click
         Dim strBuf As Integer
 
+        lengthRefused = False
         If Me.SubjectEdit.Checked Then
             ' Val reads leading digits only, so an empty or non-numeric box gives 0 and is
             ' rejected. The box accepts at most two characters.
@@ -190,6 +196,7 @@ Public Class frmOption
 
                 Me.txtSubjectByte.Focus()
 
+                lengthRefused = True
                 Exit Sub
             End If
         End If
@@ -250,9 +257,8 @@ Public Class frmOption
 
     Private Sub btnOk_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnOk.Click
         btnDo_Click(eventSender, eventArgs)
-        ' The form closes even when btnDo_Click stopped at the length check, in which case nothing
-        ' was saved.
-        Me.Close()
+        ' The form stays open when btnDo_Click stopped at the length check, so the edits are kept.
+        If Not lengthRefused Then Me.Close()
 	End Sub
 	
 	Private Sub txtSubjectByte_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSubjectByte.TextChanged

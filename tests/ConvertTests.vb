@@ -135,10 +135,23 @@ Public Class ConvertTests
         StartMain()
         MenuPath(frm1.Menu, "機種設定", "SANYO系").PerformClick()
         Dim output As String = Convert(VmgFile(
-            Vmsg({HanakoDate, "Subject: x"}),
+            Vmsg({HanakoDate, "CHARSET=ISO-2022-JP", "Subject: x"}),
             Vmsg({"Date: Tue, 02 Jan 2007 08:00:00 +0900", "Subject: y"}, irmcType:="SMS")))
         Assert.Equal({"20070101123456.@VMGtoEML.example.eml", "20070102080000.hanako@example.jp.eml"}, OutNames(output))
         Assert.StartsWith("Message-Id: 20070102080000.hanako@example.jp" & vbCrLf & "From: <hanako@example.jp>" & vbCrLf & "To: <09012345678>" & vbCrLf & "Content-Type: text/plain; charset=SHIFT_JIS" & vbCrLf, ReadOut(output, "20070102080000.hanako@example.jp.eml"))
+        frm1.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Digest_WhoseDataRunsToTheEndOfTheFileEndsTheRun()
+        StartMain()
+        Dim input As String = VmgFile(Vmsg({HanakoDate, "From: hanako@example.jp"}), {"BEGIN:VMSG", "X-JPG-MSGTYPE:DIGEST", "X-JPG-DIGESTDATA:0123", "4567"})
+        ' A conversion that never ends would stop the whole run; this ends it with a failure.
+        Using watchdog As New Threading.Timer(Sub(state) Environment.Exit(1), Nothing, 60000, Threading.Timeout.Infinite)
+            Dim output As String = Convert(input)
+            Assert.Equal({HanakoFile}, OutNames(output))
+        End Using
+        Assert.Equal("コンバートが終了しました．．．　　", Messages(1))
         frm1.Close()
     End Sub
 

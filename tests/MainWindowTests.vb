@@ -47,11 +47,14 @@ Public Class MainWindowTests
         Assert.Equal("", frm1.Txt_input.Text)
         Assert.Equal({"ファイルをドロップしてくださいm(__)m　　", "vMessageファイルではありませんm(__)m　　"}, Messages)
 
+        ' A drop after choosing a folder once reads the dropped files, not a folder.
+        frm1.FolderBrowserDialog1.SelectedPath = folder
+        Answering(Sub() frm1.Button1.PerformClick(), Reply(DialogResult.Yes), PickFolder())
         Drop(frm1.Txt_input, files(1), files(0))
         Assert.Equal(files(0), frm1.Txt_input.Text)
         frm1.Txt_output.Text = Path.Combine(folder, "out")
         Answering(Sub() frm1.Button3.PerformClick(), Reply(DialogResult.OK), Reply(DialogResult.OK))
-        Assert.Equal("コンバートが終了しました．．．　　", Messages(2))
+        Assert.Equal("コンバートが終了しました．．．　　", Messages(3))
         Assert.Single(Directory.GetFiles(Path.Combine(folder, "out")))
         frm1.Close()
     End Sub
@@ -87,11 +90,13 @@ Public Class MainWindowTests
                       options.txtSubjectByte.Text = "51"
                       options.btnDo.PerformClick()
                       Assert.Equal("", GetSetting("VMGtoEML", "Option", "FolderPath"))
+                      options.btnOk.PerformClick()
+                      Assert.True(options.Visible)
                       options.txtSubjectByte.Text = "20"
                       options.Option1.Checked = True
                       options.btnOk.PerformClick()
-                  End Sub, Reply(DialogResult.OK))
-        Assert.Equal({"1 ～ 50の間で設定して下さい．．．　　"}, Messages)
+                  End Sub, Reply(DialogResult.OK), Reply(DialogResult.OK))
+        Assert.Equal({"1 ～ 50の間で設定して下さい．．．　　", "1 ～ 50の間で設定して下さい．．．　　"}, Messages)
         Assert.Equal(folder & "\VMGtoEML", frm1.Txt_output.Text)
         frm1.Close()
 
