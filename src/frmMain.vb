@@ -34,7 +34,6 @@ Partial Public Class frmMain
             ByVal sender As Object, _
             ByVal e As System.EventArgs _
     ) Handles MyBase.Load
-        Dim optModel As String
         execPath = Application.StartupPath
         AttachFolderPath = System.IO.Path.Combine(execPath, "attach")
         ExecMode = "ve"
@@ -76,10 +75,9 @@ Partial Public Class frmMain
         End If
         '機種設定
         ModelCode = optModelCode
-        optModel = ModelCode
         ' An unknown stored code falls back to SH. Closing saves ModelCode, so the stored value is
         ' replaced on exit.
-        Select Case optModel
+        Select Case ModelCode
             Case "SH"
                 menuSharp.Checked = True
                 menuSharp3G.Checked = False
@@ -489,7 +487,6 @@ ERH:
         ' Converts each vMessage in the input files to one .eml file, or appends it to one
         ' delimited text file. Headers are rebuilt from the vCards and options, and BASP21 parses
         ' the result.
-        Dim counter As Integer
         Dim i As Integer
         Dim LastProgress, NowProgress As Long
         Dim TotalLines As Long
@@ -502,7 +499,6 @@ ERH:
         Dim flgBody As Boolean
         Dim flgIrmcSms As Boolean
         Dim FileNow As Integer
-        Dim MsgCount As Integer
         Dim vmgFileName As String
         Dim cEMLFile As String
         Dim objTempFile As String
@@ -533,7 +529,6 @@ ERH:
         Dim cFileNameTmp As String
         Dim cFileNameTmp2 As String
         Dim cIRMCTYPE As String
-        Dim cSubjectLine As String
         Dim objTemp2 As String
         Dim ReadConvMail1 As String
         Dim ReadConvMail2 As String
@@ -541,7 +536,6 @@ ERH:
         Dim cFROMNAME2 As String
         Dim tmpOneLine As String
         Dim tmpOneLine2 As String
-        Dim cNewLine As String
         Dim TempCount As Integer
         Dim AddrCount As Integer
         Dim objWriter1 As System.IO.StreamWriter
@@ -629,7 +623,6 @@ ERH:
         ProgressForm.Label1.Text = "メールデータをコンバートしています．．．" & vbNewLine & vbNewLine & "しばらくお待ち下さいm(_ _)m"
         ProgressForm.Label1.Refresh()
 
-        MsgCount = 1
         For i = 0 To fileNameArray.Count - 1
             vmgFileName = fileNameArray.Item(i)
             objReader1 = New System.IO.StreamReader(vmgFileName, System.Text.Encoding.GetEncoding(932))
@@ -638,7 +631,6 @@ ERH:
             Loop Until (objReader1.Peek() = -1) OrElse (objReader1.ReadLine = cBeginVmsg)
 
             cEML = ""
-            counter = 0
             ' One temp file in the program folder is overwritten for each message and deleted
             ' after the last file.
             objTempFile = System.IO.Path.Combine(execPath, "temp.tmp")
@@ -718,7 +710,6 @@ ERH:
                         Else
                             cIRMCTYPE = "INET"
                         End If
-                        cSubjectLine = mailItems(4)
                         bodyItems = Split(mailItems(5), ": ", 2)
                         bodyHead = bodyItems(0)
                         If bodyHead.ToLower = "body" Then
@@ -941,9 +932,7 @@ ERH:
                     End If
 
                 ElseIf cOneLine1 = "BEGIN:VMSG" Then
-                    MsgCount = MsgCount + 1
                     cEML = "" '行情報を開放
-                    counter = 0
                     flgMsgId = False
                     flgVCard = 0
                     cFROM = ""
@@ -1049,8 +1038,7 @@ ERH:
                                     ' e.g. name==?ISO-2022-JP?B?xxx?= becomes
                                     ' name="=?ISO-2022-JP?B?xxx?=".
                                     If InStr(cOneLine1, "name==?") > 0 Then
-                                        cNewLine = "name=" & Chr(34) & "=?"
-                                        cOneLine1 = Replace(cOneLine1, "name==?", cNewLine)
+                                        cOneLine1 = Replace(cOneLine1, "name==?", "name=" & Chr(34) & "=?")
                                         cOneLine1 = cOneLine1 & Chr(34)
                                     End If
                                     flgAttach = False
