@@ -495,7 +495,7 @@ ERH:
         Dim flgVCard As Integer
         Dim flgMsgId As Boolean
         Dim flgAddTo As Boolean
-        Dim flgVSMS As Boolean
+        Dim flgSubject As Boolean
         Dim flgBody As Boolean
         Dim flgIrmcSms As Boolean
         Dim FileNow As Integer
@@ -505,11 +505,11 @@ ERH:
         Dim tmpTime As Date
         Dim ans As Integer
         Dim mailItems As Object
-        Dim ReadConvItem As Object
+        Dim subjectItems As Object
         Dim bodyItems As Object
-        Dim objTemp As Object
+        Dim headerItems As Object
         Dim lineItems As Object
-        Dim ADDR3 As Object
+        Dim toItems As Object
         Dim receivedItems As Object
         Dim cReceived As Object
         Dim cEML As String
@@ -517,7 +517,7 @@ ERH:
         Dim cColumn1 As String
         Dim cOneLine1 As String
         Dim cOneLine2 As String
-        Dim ADDR4 As String
+        Dim tmpToLine As String
         Dim bodyHead As String
         Dim cCharSet As String
         Dim cFROM As String
@@ -529,11 +529,11 @@ ERH:
         Dim cFileNameTmp As String
         Dim cFileNameTmp2 As String
         Dim cIRMCTYPE As String
-        Dim objTemp2 As String
-        Dim ReadConvMail1 As String
-        Dim ReadConvMail2 As String
-        Dim cFROMADDRESS2 As String
-        Dim cFROMNAME2 As String
+        Dim cHeaderName As String
+        Dim cSavedSubject As String
+        Dim cNewSubject As String
+        Dim cAddress As String
+        Dim cName As String
         Dim tmpOneLine As String
         Dim tmpOneLine2 As String
         Dim TempCount As Integer
@@ -543,7 +543,7 @@ ERH:
         Dim tempWriter As System.IO.StreamWriter
         Dim objWriter3 As System.IO.StreamWriter
         Dim objWriter4 As System.IO.StreamWriter
-        Dim objReader9 As System.IO.StreamReader
+        Dim objCountReader As System.IO.StreamReader
         Dim objReader1 As System.IO.StreamReader
         Dim objReader2 As System.IO.StreamReader
         Dim objTempFileDelete As System.IO.FileInfo
@@ -612,12 +612,12 @@ ERH:
         For i = 0 To fileNameArray.Count - 1
             vmgFileName = fileNameArray.Item(i)
             ' All reading and writing uses code page 932, Shift_JIS.
-            objReader9 = New System.IO.StreamReader(vmgFileName, System.Text.Encoding.GetEncoding(932))
-            While objReader9.Peek() > -1
-                cOneLine1 = objReader9.ReadLine
+            objCountReader = New System.IO.StreamReader(vmgFileName, System.Text.Encoding.GetEncoding(932))
+            While objCountReader.Peek() > -1
+                cOneLine1 = objCountReader.ReadLine
                 TotalLines = TotalLines + 1
             End While
-            objReader9.Close()
+            objCountReader.Close()
         Next
         ProgressForm.ProgressBar1.Value = 0
         ProgressForm.Label1.Text = "メールデータをコンバートしています．．．" & vbNewLine & vbNewLine & "しばらくお待ち下さいm(_ _)m"
@@ -771,16 +771,16 @@ ERH:
                                 ' Only element 0 of each result, the subject, is compared. Equal
                                 ' subjects count as the same message, so converting the same
                                 ' backup twice adds no files.
-                                ReadConvItem = bobj.ReadMail(cEMLFile, "subject:nobody:nofile:", AttachFolderPath)
-                                ReadConvMail1 = ReadConvItem(0)
-                                ReadConvItem = bobj.ReadMail(objTempFile, "subject:nobody:nofile:", AttachFolderPath)
-                                ReadConvMail2 = ReadConvItem(0)
+                                subjectItems = bobj.ReadMail(cEMLFile, "subject:nobody:nofile:", AttachFolderPath)
+                                cSavedSubject = subjectItems(0)
+                                subjectItems = bobj.ReadMail(objTempFile, "subject:nobody:nofile:", AttachFolderPath)
+                                cNewSubject = subjectItems(0)
                                 ' A subject that is made from the body below is compared as it
                                 ' will be written.
-                                If (optSubjectEdit = 1) And (ReadConvMail2 = "subject:" Or ReadConvMail2 = "Subject: ") And (optSubjectType <> 1 Or cIRMCTYPE = "SMS") Then
-                                    ReadConvMail2 = "Subject: " & Mid(Replace(Replace(Replace(Replace(cVSMSBODY, Chr(13) & Chr(10), ""), Chr(13), ""), Chr(10), ""), Chr(9), "   "), 1, optSubjectByte)
+                                If (optSubjectEdit = 1) And (cNewSubject = "subject:" Or cNewSubject = "Subject: ") And (optSubjectType <> 1 Or cIRMCTYPE = "SMS") Then
+                                    cNewSubject = "Subject: " & Mid(Replace(Replace(Replace(Replace(cVSMSBODY, Chr(13) & Chr(10), ""), Chr(13), ""), Chr(10), ""), Chr(9), "   "), 1, optSubjectByte)
                                 End If
-                                If ReadConvMail1 = ReadConvMail2 Then
+                                If cSavedSubject = cNewSubject Then
                                     Exit For
                                 End If
                                 cFileNameTmp2 = cFileNameTmp & "_" & CStr(FileNow)
@@ -790,81 +790,81 @@ ERH:
                         End If
 
                         cEML = ""
-                        flgVSMS = False
+                        flgSubject = False
                         flgBody = False
                         objReader2 = New System.IO.StreamReader(objTempFile, System.Text.Encoding.GetEncoding(932))
                         Do While objReader2.Peek() > -1
                             cOneLine2 = objReader2.ReadLine
-                            objTemp = Split(cOneLine2, ": ")
-                            objTemp2 = objTemp(0)
+                            headerItems = Split(cOneLine2, ": ")
+                            cHeaderName = headerItems(0)
                             ' Lines after the first empty one are the body and are not read as
                             ' headers.
                             If cOneLine2 = "" Then flgBody = True
-                            If flgBody Then objTemp2 = ""
+                            If flgBody Then cHeaderName = ""
                             ' optAddressEdit holds a string and is compared as a number.
                             ' AddressOpen sets it to "0" when address.txt is missing, which turns
                             ' replacement off.
                             If optAddressEdit = 1 Then
-                                If objTemp2.ToLower = "from" Then
-                                    cFROMADDRESS2 = PicUpAddress(objTemp(1))
-                                    cFROMNAME2 = ""
+                                If cHeaderName.ToLower = "from" Then
+                                    cAddress = PicUpAddress(headerItems(1))
+                                    cName = ""
                                     ' AddressTbl and NameTbl are parallel lists filled together by
                                     ' AddressOpen. The first matching address wins.
                                     For TempCount = 0 To AddressTbl.Count - 1
-                                        If AddressTbl.Item(TempCount) = cFROMADDRESS2 Then
-                                            cFROMNAME2 = NameTbl.Item(TempCount)
+                                        If AddressTbl.Item(TempCount) = cAddress Then
+                                            cName = NameTbl.Item(TempCount)
                                             Exit For
                                         End If
                                     Next TempCount
-                                    If cFROMNAME2 <> "" Then
-                                        cFROMADDRESS2 = cFROMNAME2 & " <" & cFROMADDRESS2 & ">"
-                                        cOneLine2 = objTemp(0) & ": " & cFROMADDRESS2
+                                    If cName <> "" Then
+                                        cAddress = cName & " <" & cAddress & ">"
+                                        cOneLine2 = headerItems(0) & ": " & cAddress
                                     End If
                                 End If
-                                If objTemp2.ToLower = "to" Then
+                                If cHeaderName.ToLower = "to" Then
                                     ' A To header ending with "," continues on the next line.
                                     ' Those lines are joined before the addresses are split.
-                                    Do Until (objTemp(1).EndsWith(",") = False)
-                                        ADDR4 = objReader2.ReadLine
-                                        objTemp(1) = objTemp(1) + ADDR4
+                                    Do Until (headerItems(1).EndsWith(",") = False)
+                                        tmpToLine = objReader2.ReadLine
+                                        headerItems(1) = headerItems(1) + tmpToLine
                                     Loop
                                     ' Drops the space after each comma so the parts split cleanly.
                                     ' They are joined again with ", " below.
-                                    objTemp(1) = Replace(objTemp(1), ", ", ",")
-                                    ADDR3 = Split(objTemp(1), ",")
-                                    For AddrCount = 0 To UBound(ADDR3)
-                                        cFROMADDRESS2 = PicUpAddress(ADDR3(AddrCount))
-                                        cFROMNAME2 = ""
+                                    headerItems(1) = Replace(headerItems(1), ", ", ",")
+                                    toItems = Split(headerItems(1), ",")
+                                    For AddrCount = 0 To UBound(toItems)
+                                        cAddress = PicUpAddress(toItems(AddrCount))
+                                        cName = ""
                                         For TempCount = 0 To AddressTbl.Count - 1
-                                            If AddressTbl.Item(TempCount) = cFROMADDRESS2 Then
-                                                cFROMNAME2 = NameTbl.Item(TempCount)
+                                            If AddressTbl.Item(TempCount) = cAddress Then
+                                                cName = NameTbl.Item(TempCount)
                                                 Exit For
                                             End If
                                         Next TempCount
-                                        If cFROMNAME2 <> "" Then
-                                            ADDR3(AddrCount) = cFROMNAME2 & " <" & cFROMADDRESS2 & ">"
+                                        If cName <> "" Then
+                                            toItems(AddrCount) = cName & " <" & cAddress & ">"
                                         End If
                                     Next AddrCount
-                                    cOneLine2 = objTemp(0) & ": "
-                                    For AddrCount = 0 To UBound(ADDR3)
+                                    cOneLine2 = headerItems(0) & ": "
+                                    For AddrCount = 0 To UBound(toItems)
                                         If AddrCount <> 0 Then
                                             cOneLine2 = cOneLine2 & ", "
                                         End If
-                                        cOneLine2 = cOneLine2 + ADDR3(AddrCount)
+                                        cOneLine2 = cOneLine2 + toItems(AddrCount)
                                     Next AddrCount
                                 End If
                             End If
-                            ' flgVSMS records that a Subject header existed. Without one, a
+                            ' flgSubject records that a Subject header existed. Without one, a
                             ' Subject line is prepended after the loop.
-                            If objTemp2.ToLower = "subject" Then
-                                flgVSMS = True
+                            If cHeaderName.ToLower = "subject" Then
+                                flgSubject = True
                                 ' A subject is built only when the header is present but empty.
                                 ' Type 1 limits this to SMS messages; any other type applies it to
                                 ' every message. Line breaks are removed, tabs become three
                                 ' spaces, and Mid keeps the first optSubjectByte characters. With
                                 ' the default 10, a 25-character body gives its first 10
                                 ' characters, and a shorter body is kept whole.
-                                If (optSubjectEdit = 1) And (objTemp(1) = "") Then
+                                If (optSubjectEdit = 1) And (headerItems(1) = "") Then
                                     If (optSubjectType = 1) Then
                                         If cIRMCTYPE = "SMS" Then
                                             cSubject = cVSMSBODY
@@ -872,7 +872,7 @@ ERH:
                                             cSubject = Replace(cSubject, Chr(13), "")
                                             cSubject = Replace(cSubject, Chr(10), "")
                                             cSubject = Replace(cSubject, Chr(9), "   ")
-                                            cOneLine2 = objTemp(0) & ": " & Mid(cSubject, 1, optSubjectByte)
+                                            cOneLine2 = headerItems(0) & ": " & Mid(cSubject, 1, optSubjectByte)
                                         End If
                                     Else
                                         cSubject = cVSMSBODY
@@ -881,7 +881,7 @@ ERH:
                                         cSubject = Replace(cSubject, Chr(13), "")
                                         cSubject = Replace(cSubject, Chr(10), "")
                                         cSubject = Replace(cSubject, Chr(9), "   ")
-                                        cOneLine2 = objTemp(0) & ": " & Mid(cSubject, 1, optSubjectByte)
+                                        cOneLine2 = headerItems(0) & ": " & Mid(cSubject, 1, optSubjectByte)
                                     End If
                                 End If
                             End If
@@ -893,7 +893,7 @@ ERH:
                         If flgMsgId = False Then
                             cEML = "Message-Id: " & cFileNameTmp2 & vbNewLine & cEML
                         End If
-                        If (flgVSMS = False) AndAlso (optSubjectEdit = 1) Then
+                        If (flgSubject = False) AndAlso (optSubjectEdit = 1) Then
                             If optSubjectType = 1 Then
                                 If cIRMCTYPE = "SMS" Then
                                     cSubject = cVSMSBODY
