@@ -49,7 +49,7 @@ Public Class frmAddEdit
     ''' -1 means no column has been sorted yet, so the first header click always sorts ascending.
     ''' </summary>
     Private intPrevSortColumn As Integer = -1
-    Private intPrevSorting As System.Windows.Forms.SortOrder = 0
+    Private intPrevSorting As System.Windows.Forms.SortOrder = System.Windows.Forms.SortOrder.None
 
     Private Sub frmAddEdit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
@@ -83,7 +83,7 @@ Public Class frmAddEdit
             Me.ListView1.Columns(2).Width = CInt(strCol2)
             ' Column 3 holds the type text used for sorting and stays hidden at width 0; its width
             ' is never saved.
-            Me.ListView1.Columns(3).Width = CInt(0)
+            Me.ListView1.Columns(3).Width = 0
         End If
 
         ' Declare variables.
@@ -216,9 +216,9 @@ Public Class frmAddEdit
     Private Sub frmAddEdit_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim myResult As Integer
         If EditFlag = 1 Then
-            ' 3 + 32 gives Yes, No and Cancel with the question icon; Cancel keeps the window open
-            ' and the changes unsaved. Otherwise the window closes once this handler returns.
-            myResult = MsgBox("データが更新されています。" + Chr(13) + "保存しますか？", 3 + 32, "確認")
+            ' Cancel keeps the window open and the changes unsaved. Otherwise the window closes
+            ' once this handler returns.
+            myResult = MsgBox("データが更新されています。" + Chr(13) + "保存しますか？", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question, "確認")
             Select Case myResult
                 Case vbYes
                     '保存実行

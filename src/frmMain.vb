@@ -249,11 +249,10 @@ Partial Public Class frmMain
             ans = MessageBox.Show("フォルダを指定して、その中の全てのemlファイルを取り込みますか？　　" & vbCrLf & "（『いいえ』を選択した場合、大量のファイルは取り込めない場合があります。）　　", "質問", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
         End If
 
-        ' MsgBoxResult and DialogResult share the values for Yes and No.
         Select Case ans
-            Case MsgBoxResult.Yes
+            Case System.Windows.Forms.DialogResult.Yes
                 openMode = "folder"
-            Case MsgBoxResult.No
+            Case System.Windows.Forms.DialogResult.No
                 openMode = "file"
         End Select
 
@@ -467,11 +466,10 @@ ERH:
         If Err.Number <> 0 Then
             ERRSTR = Err.Description & Chr(13)
             Select Case Err.Number
-                ' Under Option Strict Off the string is compared as a number. 76 and 53 are the VB
-                ' runtime codes for path not found and file not found.
-                Case "76"
+                ' 76 and 53 are the VB runtime codes for path not found and file not found.
+                Case 76
                     ERRSTR = "出力先のパスが見つかりません！" & Chr(13)
-                Case "53"
+                Case 53
                     ERRSTR = "入力ファイルが見つかりません！" & Chr(13)
                 Case Else
             End Select
