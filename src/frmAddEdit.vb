@@ -92,7 +92,7 @@ Public Class frmAddEdit
 
         Dim s As String
         Dim st As String
-        Dim objW As System.IO.StreamReader
+        Dim objReader As System.IO.StreamReader
         Dim addQuery As Object
         Dim ary1 As Object
 
@@ -168,13 +168,13 @@ Public Class frmAddEdit
 
             ' Each line is "address,name" in code page 932, as menuSave writes it; empty lines and
             ' lines starting with "#" are skipped. The name is all that follows the first comma.
-            objW = New System.IO.StreamReader(s, System.Text.Encoding.GetEncoding(932))
+            objReader = New System.IO.StreamReader(s, System.Text.Encoding.GetEncoding(932))
             ListView1.BeginUpdate()
             ' w counts only added rows, so it stays equal to the new row's index as long as the
             ' list starts empty.
             w = 0
-            Do While objW.Peek > -1
-                addQuery = objW.ReadLine
+            Do While objReader.Peek > -1
+                addQuery = objReader.ReadLine
 
                 If addQuery <> "" And Mid(addQuery, 1, 1) <> "#" Then ' ヘッダ行＆空行
                     ary1 = Split(addQuery, ",", 2)
@@ -199,7 +199,7 @@ Public Class frmAddEdit
                     w += 1
                 End If
             Loop
-            objW.Close()
+            objReader.Close()
             ListView1.EndUpdate()
             If ListView1.Items.Count > 0 Then
                 ListView1.Items(0).Selected = True
@@ -244,7 +244,7 @@ Public Class frmAddEdit
     End Sub
 
     Private Sub menuOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuOpen.Click
-        Dim objW As System.IO.StreamReader
+        Dim objReader As System.IO.StreamReader
         Dim addQuery As String, addName As String, addAddress As String
         Dim addWork(), addWork2() As Object
         Dim w As Integer, fname As String
@@ -266,10 +266,10 @@ Public Class frmAddEdit
 
         ListView1.BeginUpdate()
 
-        objW = New System.IO.StreamReader(fname, System.Text.Encoding.GetEncoding(932))
+        objReader = New System.IO.StreamReader(fname, System.Text.Encoding.GetEncoding(932))
 
-        Do While objW.Peek > -1
-            addQuery = objW.ReadLine
+        Do While objReader.Peek > -1
+            addQuery = objReader.ReadLine
             addCell = False
             ' Only lines that hold a colon are read, and just the first two Split parts are used,
             ' so any value text after a second colon is dropped.
@@ -343,7 +343,7 @@ LOOP_NEXT:
 
         Loop
 
-        objW.Close()
+        objReader.Close()
 
         ListView1.EndUpdate()
 
@@ -396,9 +396,9 @@ LOOP_NEXT:
         addExecName = ""
         addExecAddress = ""
 
-        Dim objW As New frmAddEdit2
+        Dim dlg As New frmAddEdit2
 
-        objW.ShowDialog(Me)
+        dlg.ShowDialog(Me)
 
         ' The dialog reports back through the shared addExec variables; "cancel" aborts, and any
         ' other mode is taken as accepted.
@@ -453,9 +453,9 @@ LOOP_NEXT:
         addExecName = ListView1.FocusedItem.SubItems(1).Text
         addExecAddress = ListView1.FocusedItem.SubItems(2).Text
 
-        Dim objW As New frmAddEdit2
+        Dim dlg As New frmAddEdit2
 
-        objW.ShowDialog(Me)
+        dlg.ShowDialog(Me)
 
         If addExecMode = "cancel" Then
             Exit Sub
@@ -540,9 +540,9 @@ LOOP_NEXT:
 
     Private Sub menuSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuSearch.Click, menu2Search.Click
 
-        Dim objSerach As New frmAddSearch
+        Dim dlg As New frmAddSearch
 
-        objSerach.ShowDialog(Me)
+        dlg.ShowDialog(Me)
 
 
     End Sub
@@ -700,7 +700,7 @@ LOOP_NEXT:
         StatusBar1.Panels(0).Text = ""
     End Sub
 
-    Private Overloads Function addTypeGet(ByVal parAddress As String) As String
+    Private Function addTypeGet(ByVal parAddress As String) As String
 
         Dim xType As String = ""
 

@@ -179,17 +179,17 @@ Public Class frmOption
     End Sub
 
     Private Sub btnDo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnDo.Click
-        Dim strBuf As Integer
+        Dim subjectLength As Integer
 
         lengthRefused = False
         If Me.SubjectEdit.Checked Then
             ' Val reads leading digits only, so an empty or non-numeric box gives 0 and is
             ' rejected. The box accepts at most two characters.
-            strBuf = CInt(Val(Me.txtSubjectByte.Text))
+            subjectLength = CInt(Val(Me.txtSubjectByte.Text))
 
             ' The range check runs only while subject generation is on; otherwise the text is
             ' saved without validation.
-            If strBuf < 1 Or strBuf > 50 Then
+            If subjectLength < 1 Or subjectLength > 50 Then
                 MessageBox.Show( _
                 "1 ～ 50の間で設定して下さい．．．　　", _
                 "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
