@@ -249,7 +249,7 @@ Public Class frmAddEdit
         Dim addWork(), addWork2() As Object
         Dim w As Integer, fname As String
         Dim xType As String
-        Dim addCell As Boolean
+        Dim addRow As Boolean
 
         StatusBar1.Panels(0).Text = ""
         frm1.OpenFileDialog1.Filter = "vCardファイル (*.vcf)|*.vcf"
@@ -270,7 +270,7 @@ Public Class frmAddEdit
 
         Do While objReader.Peek > -1
             addQuery = objReader.ReadLine
-            addCell = False
+            addRow = False
             ' Only lines that hold a colon are read, and just the first two Split parts are used,
             ' so any value text after a second colon is dropped.
             If addQuery <> "" And InStr(1, addQuery, ":") <> 0 Then ' 空行＆アドレス音声読み以外取り込み
@@ -293,19 +293,19 @@ Public Class frmAddEdit
                 ' TEL lines are taken even when their value is empty; the two plain EMAIL types
                 ' are taken only with a value.
                 If xType = "TEL;CELL" Then
-                    addCell = True
+                    addRow = True
                 End If
                 If xType = "EMAIL;INTERNET" And addAddress <> "" Then
-                    addCell = True
+                    addRow = True
                 End If
                 If xType = "EMAIL;CELL" And addAddress <> "" Then
-                    addCell = True
+                    addRow = True
                 End If
                 If xType = "TEL;PREF;CELL" Then
-                    addCell = True
+                    addRow = True
                 End If
                 If xType = "EMAIL;PREF;CELL" Then
-                    addCell = True
+                    addRow = True
                 End If
                 ' Any line whose value holds 070, 080 or 090 followed by eight digits is taken,
                 ' whatever its property; for example "09012345678". The pattern is not anchored
@@ -313,9 +313,9 @@ Public Class frmAddEdit
                 If Regex.IsMatch(addAddress, "090\d{8}", RegexOptions.Compiled) Or _
                     Regex.IsMatch(addAddress, "080\d{8}", RegexOptions.Compiled) Or _
                     Regex.IsMatch(addAddress, "070\d{8}", RegexOptions.Compiled) Then
-                    addCell = True
+                    addRow = True
                 End If
-                If addCell = True Then
+                If addRow = True Then
                     Dim Itm As ListViewItem
                     ' A row is skipped only when both name and address already appear on one row,
                     ' including rows added earlier from the same file; the same address under

@@ -17,7 +17,7 @@ Public Class frmOption
 		Me.Close()
 	End Sub
 
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnFolder.Click
+    Private Sub BtnFolder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnFolder.Click
         '**********************************************************************************
         '処理概要：フォルダ選択ダイアログを表示する
         '引き数　：
